@@ -30,7 +30,7 @@ Public Class DienstTests
         End Using
 
         Dim belege As New List(Of String)
-        Warten(Function() Directory.GetFiles(ordner).Except(vorher).Count() >= 2, 30)
+        Warten(Function() Directory.Exists(ordner) AndAlso Directory.GetFiles(ordner).Except(vorher).Count() >= 2, 30)
         For Each pdf In Directory.GetFiles(ordner).Except(vorher)
             Dim pdftotext = Process.Start(New ProcessStartInfo("pdftotext", """" & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
             belege.Add(pdftotext.StandardOutput.ReadToEnd())

@@ -8,7 +8,7 @@ Public Class FormTests
         Using form As New Global.Boersendruck.Boersendruck()
             form.Show()
             Assert.Equal("Börse - Version 1.4 Pringing Server", form.Text)
-            Assert.NotNull(form.Icon)
+            Assert.NotNull(New ComponentModel.ComponentResourceManager(form.GetType()).GetObject("$this.Icon"))
             Assert.Contains("PDF", form.cbDrucker.Items.Cast(Of String)())
         End Using
     End Sub
