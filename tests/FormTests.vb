@@ -1,3 +1,5 @@
+Imports System.Diagnostics
+
 ''' <summary>
 ''' Die Jobs des Fensters: Start, Druckermodus, Intervall und Proxy-Felder.
 ''' </summary>
@@ -10,6 +12,11 @@ Public Class FormTests
             Assert.Equal("Börse - Version 1.4 Pringing Server", form.Text)
             Assert.NotNull(New ComponentModel.ComponentResourceManager(form.GetType()).GetObject("$this.Icon"))
             Assert.Contains("PDF", form.cbDrucker.Items.Cast(Of String)())
+        End Using
+        ' Das Programm selbst: My.Application macht das Formular zum Hauptfenster, und es läuft weiter
+        Using programm = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Boersendruck.exe") & """") With {.UseShellExecute = False})
+            Assert.False(programm.WaitForExit(5000))
+            programm.Kill()
         End Using
     End Sub
 
