@@ -43,7 +43,7 @@ Module Bestelldienst
             zeile = reader.ReadLine()
         Loop
 
-        Dim kopf As String = "HTTP/1.1 200 OK"
+        Dim kopf As String = "HTTP/1.1 404 Not Found"
         Dim inhalt As String = Nothing
         Dim url As Uri = Nothing
         If Anmeldung IsNot Nothing AndAlso login <> Anmeldung Then
@@ -51,10 +51,7 @@ Module Bestelldienst
         ElseIf Uri.TryCreate(anfrage(1), UriKind.Absolute, url) AndAlso url.Host = "printserver.example" Then
             inhalt = Seite(url.AbsolutePath, Parameter(url.Query))
         End If
-        If inhalt Is Nothing Then
-            If kopf.StartsWith("HTTP/1.1 200") Then kopf = "HTTP/1.1 404 Not Found"
-            inhalt = ""
-        End If
+        If inhalt IsNot Nothing Then kopf = "HTTP/1.1 200 OK" Else inhalt = ""
         Console.WriteLine(anfrage(1) & " -> " & kopf.Split(ChrW(13))(0) & " " & inhalt)
 
         Dim antwort As Byte() = Text.Encoding.UTF8.GetBytes(inhalt)
