@@ -1,7 +1,3 @@
-Imports System.Diagnostics
-Imports System.Net
-Imports System.Net.Sockets
-
 ''' <summary>
 ''' Die Jobs mit dem Bestelldienst: Drucken, Statistik und Fehler, alle über die Proxy-Felder.
 ''' </summary>

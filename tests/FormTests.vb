@@ -1,5 +1,3 @@
-Imports System.Diagnostics
-
 ''' <summary>
 ''' Die Jobs des Fensters: Start, Druckermodus, Intervall und Proxy-Felder.
 ''' </summary>

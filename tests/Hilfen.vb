@@ -1,6 +1,3 @@
-Imports System.Diagnostics
-Imports System.Reflection
-
 ' Die Formulare laufen auf dem Thread des Tests, darum nacheinander.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
