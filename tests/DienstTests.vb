@@ -66,15 +66,15 @@ Public Class DienstTests
         frei.Start()
         Dim falsch As New TcpListener(IPAddress.Loopback, 0)
         falsch.Start()
-        Dim antwort = Tasks.Task.Run(Sub()
-                                         Using client = falsch.AcceptTcpClient(), stream = client.GetStream()
-                                             Dim reader As New StreamReader(stream)
-                                             Do While reader.ReadLine() <> ""
-                                             Loop
-                                             Dim bytes = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 6" & vbCrLf & vbCrLf & "kaputt")
-                                             stream.Write(bytes, 0, bytes.Length)
-                                         End Using
-                                     End Sub)
+        Tasks.Task.Run(Sub()
+                           Using client = falsch.AcceptTcpClient(), stream = client.GetStream()
+                               Dim reader As New StreamReader(stream)
+                               Do While reader.ReadLine() <> ""
+                               Loop
+                               Dim bytes = Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 6" & vbCrLf & vbCrLf & "kaputt")
+                               stream.Write(bytes, 0, bytes.Length)
+                           End Using
+                       End Sub)
         frei.Stop()
 
         For Each proxy In {frei.LocalEndpoint.ToString(), falsch.LocalEndpoint.ToString()}
