@@ -192,6 +192,8 @@ ErrHandler:
     Public Function spooler()
         On Error GoTo ErrHandler
 
+        ' Emptied first, so a failed request leaves no IDs of the last batch to be printed again.
+        Druckauftraege = New String() {}
         Dim request As WebRequest = WebRequest.Create("http://printserver.example/api/printing.php") ' url to request
         request.Credentials = CredentialCache.DefaultCredentials ' 407 proxy
 

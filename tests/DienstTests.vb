@@ -21,6 +21,12 @@ Public Class DienstTests
             Assert.True(Warten(Function() ausgabe.ToString().Contains("Bestellung 202: Status 2"), 60), ausgabe.ToString())
             Assert.Contains("Bestellung 201: Status 2", ausgabe.ToString())
             Assert.True(form.Aktiv.Checked And form.check.Enabled)
+
+            ' Scheitert danach die Liste der IDs, wird keine alte Bestellung noch einmal gedruckt
+            Dim bisher = ausgabe.Length
+            form.txtProxyPass.Text = "falsch"
+            form.getprintData()
+            Assert.DoesNotContain("state.php?state=1", ausgabe.ToString().Substring(bisher))
             form.Aktiv.Checked = False
             dienst.Kill()
         End Using
