@@ -383,11 +383,11 @@ ErrHandler:
     ''' <remarks></remarks>
     Private Sub txtcron_Validate(ByVal Cancel As Boolean)
         ' check if its number
-        If Not IsNumeric(txtcron.Text) Then
+        If Not IsNumeric(txtcron.Text) OrElse txtcron.Text < 1 Then
             MsgBox("Wert ist nicht numerisch - bitte Zahl eingeben!", vbExclamation, "Fehler")
             ' Setting the text raises TextChanged again, so the nested call sets the interval to
             ' 300000 ms (5 minutes) before the outer call goes on. IsNumeric("") is False, so
-            ' clearing the box also resets it.
+            ' clearing the box also resets it; so does a value below 1, which Timer.Interval rejects.
             txtcron.Text = "300000" ' set 5 minutn
             Cancel = True ' cancel
         End If
@@ -441,8 +441,8 @@ ErrHandler:
     ''' <remarks></remarks>
     Private Sub txtcron_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtcron.TextChanged
         txtcron_Validate(True) ' validier on change txt
-        ' The interval is in milliseconds. MaxLength 8 caps it at 99999999, and Timer.Interval
-        ' rejects values below 1.
+        ' The interval is in milliseconds. MaxLength 8 caps it at 99999999, and txtcron_Validate
+        ' resets values below 1.
         cron.Interval = txtcron.Text ' cron change
     End Sub
 

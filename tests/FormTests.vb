@@ -48,6 +48,11 @@ Public Class FormTests
             Assert.Equal("Wert ist nicht numerisch - bitte Zahl eingeben!", Meldung(Sub() form.txtcron.Text = "abc"))
             Assert.Equal("300000", form.txtcron.Text)
             Assert.Equal(300000, form.cron.Interval)
+
+            ' Null ist numerisch, aber kein Abstand, den der Timer nimmt
+            form.txtcron.Text = "1234"
+            Meldung(Sub() form.txtcron.Text = "0")
+            Assert.Equal(300000, form.cron.Interval)
         End Using
     End Sub
 
