@@ -37,42 +37,48 @@ Public Class myPrinter
     ''' </summary>
     Private Sub PrintPageHandler(ByVal sender As Object, ByVal args As PrintPageEventArgs)
 
-        Dim font1 = New Font("Arial", 25)
-        Dim font2 = New Font("Arial", 20)
-        Dim font3 = New Font("Arial", 15)
-        Dim font4 = New Font("Arial", 15)
-        Dim font5 = New Font("Arial", 8)
+        Dim font1 = New Font("Arial", 25, FontStyle.Bold)
+        Dim font2 = New Font("Arial", 20, FontStyle.Bold)
+        Dim font3 = New Font("Arial", 15, FontStyle.Regular)
+        Dim font4 = New Font("Arial", 15, FontStyle.Regular)
+        Dim font5 = New Font("Arial", 8, FontStyle.Italic)
 
 
         args.Graphics.DrawString( _
     TextToBePrinted, _
-    New Font(font1, FontStyle.Bold), _
+    font1, _
     Brushes.Black, _
     5, 10)
 
         args.Graphics.DrawString( _
 TextToBePrinted2, _
-New Font(font2, FontStyle.Bold), _
+font2, _
 Brushes.Black, _
 40, 40)
 
         args.Graphics.DrawString( _
 TextToBePrinted3, _
-New Font(font3, FontStyle.Regular), _
+font3, _
 Brushes.Black, _
 5, 75)
 
         args.Graphics.DrawString( _
 TextToBePrinted4, _
-New Font(font4, FontStyle.Regular), _
+font4, _
 Brushes.Black, _
 5, 105)
 
         args.Graphics.DrawString( _
 TextToBePrinted5, _
-New Font(font5, FontStyle.Italic), _
+font5, _
 Brushes.Black, _
 5, 135)
 
+        ' Fonts hold GDI handles; release them once the page is drawn.
+        font1.Dispose()
+        font2.Dispose()
+        font3.Dispose()
+        font4.Dispose()
+        font5.Dispose()
     End Sub
 End Class
