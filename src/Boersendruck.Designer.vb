@@ -38,7 +38,7 @@ Partial Class Boersendruck
         Me.cbProxy = New System.Windows.Forms.CheckBox()
         Me.txtProxyUser = New System.Windows.Forms.TextBox()
         Me.txtProxyPass = New System.Windows.Forms.TextBox()
-        Me.lblProyUser = New System.Windows.Forms.Label()
+        Me.lblProxyUser = New System.Windows.Forms.Label()
         Me.lblProxyPass = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
@@ -151,14 +151,14 @@ Partial Class Boersendruck
         Me.txtProxyPass.Size = New System.Drawing.Size(104, 20)
         Me.txtProxyPass.TabIndex = 10
         '
-        'lblProyUser
+        'lblProxyUser
         '
-        Me.lblProyUser.AutoSize = True
-        Me.lblProyUser.Location = New System.Drawing.Point(255, 144)
-        Me.lblProyUser.Name = "lblProyUser"
-        Me.lblProyUser.Size = New System.Drawing.Size(52, 13)
-        Me.lblProyUser.TabIndex = 11
-        Me.lblProyUser.Text = "Benutzer:"
+        Me.lblProxyUser.AutoSize = True
+        Me.lblProxyUser.Location = New System.Drawing.Point(255, 144)
+        Me.lblProxyUser.Name = "lblProxyUser"
+        Me.lblProxyUser.Size = New System.Drawing.Size(52, 13)
+        Me.lblProxyUser.TabIndex = 11
+        Me.lblProxyUser.Text = "Benutzer:"
         '
         'lblProxyPass
         '
@@ -175,7 +175,7 @@ Partial Class Boersendruck
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(611, 163)
         Me.Controls.Add(Me.lblProxyPass)
-        Me.Controls.Add(Me.lblProyUser)
+        Me.Controls.Add(Me.lblProxyUser)
         Me.Controls.Add(Me.txtProxyPass)
         Me.Controls.Add(Me.txtProxyUser)
         Me.Controls.Add(Me.cbProxy)
@@ -210,7 +210,7 @@ Partial Class Boersendruck
     Friend WithEvents cbProxy As System.Windows.Forms.CheckBox
     Friend WithEvents txtProxyUser As System.Windows.Forms.TextBox
     Friend WithEvents txtProxyPass As System.Windows.Forms.TextBox
-    Friend WithEvents lblProyUser As System.Windows.Forms.Label
+    Friend WithEvents lblProxyUser As System.Windows.Forms.Label
     Friend WithEvents lblProxyPass As System.Windows.Forms.Label
 
 End Class

@@ -106,7 +106,7 @@ ErrHandler:
     ''' <param name="ID"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function stautsrequest(ByVal Status As String, ByVal ID As String)
+    Public Function statusrequest(ByVal Status As String, ByVal ID As String)
         On Error GoTo ErrHandler
 
         ' Status and ID go into the query string as they are, so they must not contain characters
@@ -315,7 +315,7 @@ ErrHandler:
         For Each dokument In Druckauftraege
             ' The whole batch runs on the UI thread; each order waits at least 2 s in Sleep calls,
             ' and the form does not respond meanwhile.
-            Call stautsrequest("1", dokument.ToString) ' Inprint iD
+            Call statusrequest("1", dokument.ToString) ' Inprint iD
             Call Thread.Sleep(1000)
             Call DoPrint(dokument) ' run class
         Next
@@ -368,7 +368,7 @@ ErrHandler:
 
         Call Thread.Sleep(1000)
 
-        Call stautsrequest("2", id.ToString)
+        Call statusrequest("2", id.ToString)
 
         Exit Sub
 ErrHandler:
