@@ -308,7 +308,6 @@ ErrHandler:
 
         Call spooler()
 
-        Dim gogo As New myPrinter ' instance printer class
         Dim dokument As String
 
         ' get all documents
@@ -342,7 +341,7 @@ ErrHandler:
 
         Dim dataArray As Array = getapidata(id)
 
-        Dim gogo As New myPrinter ' instance printer class
+        Dim drucker As New myPrinter ' instance printer class
 
         ' The price comes in as whole cents and must fit Int16, at most 32767, which is 327.67.
         Dim preis As Decimal = Convert.ToInt16(dataArray(3)) ' convert value
@@ -361,7 +360,7 @@ ErrHandler:
 
         status.Refresh()
 
-        Call gogo.prt(dataArray(1) + " x " + dataArray(2), "Tisch: " + dataArray(4), _
+        Call drucker.prt(dataArray(1) + " x " + dataArray(2), "Tisch: " + dataArray(4), _
                  "E-Preis: " + einzelpreis_format + " " + dataArray(6), _
                  "G-Preis: " + gesamtpreis_format + " " + dataArray(6), _
                  "Bestellzeit: " + dataArray(5) + " Uhr  / " + dataArray(7), cbDrucker.Text)
