@@ -82,7 +82,7 @@ ErrHandler:
         ' ende proxy
 
         Dim response As WebResponse = request.GetResponse() 'get response
-        Console.WriteLine((CType(response, HttpWebResponse).StatusDescription)) ' response text
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription) ' response text
         Dim dataStream As Stream = response.GetResponseStream() ' get response as stream
         Dim reader As New StreamReader(dataStream) ' reade dstream
         Dim responseFromServer As String = reader.ReadToEnd() ' get response from server and read it 
@@ -90,10 +90,7 @@ ErrHandler:
         reader.Close() 'close and clean response and request
         response.Close()
 
-        Dim zahl As Int16 ' check the request for a number
-        zahl = Convert.ToInt16(responseFromServer)
-
-        Return zahl ' finisch
+        Return Convert.ToInt16(responseFromServer) ' check the request for a number
 
 ErrHandler:
         Call ErrHandler()
@@ -123,7 +120,7 @@ ErrHandler:
         ' ende proxy
 
         Dim response As WebResponse = request.GetResponse() ' get response
-        Console.WriteLine((CType(response, HttpWebResponse).StatusDescription)) ' get response source
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription) ' get response source
         Dim dataStream As Stream = response.GetResponseStream() ' put response in stream
         Dim reader As New StreamReader(dataStream) ' read stream
         Dim responseFromServer As String = reader.ReadToEnd() ' get text from server
@@ -164,7 +161,7 @@ ErrHandler:
         ' ende proxy
 
         Dim response As WebResponse = request.GetResponse() ' get response from webrequest
-        Console.WriteLine((CType(response, HttpWebResponse).StatusDescription)) ' write status
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription) ' write status
         Dim dataStream As Stream = response.GetResponseStream() ' en stream it
         Dim reader As New StreamReader(dataStream) ' read it
         Dim responseFromServer As String = reader.ReadToEnd() ' make string from response
@@ -206,7 +203,7 @@ ErrHandler:
         ' ende proxy
 
         Dim response As WebResponse = request.GetResponse() ' get request
-        Console.WriteLine((CType(response, HttpWebResponse).StatusDescription)) ' write return
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription) ' write return
         Dim dataStream As Stream = response.GetResponseStream() ' as stream
         Dim reader As New StreamReader(dataStream) ' read stream
         Dim responseFromServer As String = reader.ReadToEnd() ' read response
@@ -244,7 +241,7 @@ ErrHandler:
         ' ende proxy
 
         Dim response As WebResponse = request.GetResponse() ' response get
-        Console.WriteLine((CType(response, HttpWebResponse).StatusDescription)) ' write line
+        Console.WriteLine(CType(response, HttpWebResponse).StatusDescription) ' write line
         Dim dataStream As Stream = response.GetResponseStream() 'in stream
         Dim reader As New StreamReader(dataStream) ' read it
         Dim responseFromServer As String = reader.ReadToEnd() ' get stuff
@@ -253,9 +250,7 @@ ErrHandler:
 
         ' Fields by position: 1 quantity, 2 item, 3 unit price in cents, 4 table, 5 order time.
         ' Field 6 is printed after each price and field 7 after the time. Field 0 is not read.
-        Dim standart_array As Array = responseFromServer.Split("|"c) ' split
-
-        Return standart_array ' return array
+        Return responseFromServer.Split("|"c) ' split
 
 ErrHandler:
         Call ErrHandler()
@@ -314,7 +309,7 @@ ErrHandler:
         For Each dokument In Druckauftraege
             ' The whole batch runs on the UI thread; each order waits at least 2 s in Sleep calls,
             ' and the form does not respond meanwhile.
-            Call statusrequest("1", dokument.ToString) ' Inprint iD
+            Call statusrequest("1", dokument) ' Inprint iD
             Call Thread.Sleep(1000)
             Call DoPrint(dokument) ' run class
         Next
@@ -367,7 +362,7 @@ ErrHandler:
 
         Call Thread.Sleep(1000)
 
-        Call statusrequest("2", id.ToString)
+        Call statusrequest("2", id)
 
         Exit Sub
 ErrHandler:
